@@ -427,8 +427,8 @@ Namespace PKMCDO
     ''' document, its properties in ".N.properties" there.
     ''' </summary>
     Public Class KnowledgeVersion
-        Private Const STATE As String = "urn:schemas-microsoft-com:publishing:DocumentState"
-        Private Const COMMENT As String = "urn:schemas-microsoft-com:publishing:Comment"
+        Private Const STATE_PROPERTY As String = "urn:schemas-microsoft-com:publishing:DocumentState"
+        Private Const COMMENT_PROPERTY As String = "urn:schemas-microsoft-com:publishing:Comment"
 
         Private Shared Function Versions(ByVal Document As KnowledgeDocument) As List(Of String)
             Dim strFolder As String = KnowledgeDocument.VersionsFolder(Document.LocalPath)
@@ -450,7 +450,7 @@ Namespace PKMCDO
         ''' The working copy to write is the document itself.
         ''' </summary>
         Public Function Checkout(ByVal Document As KnowledgeDocument) As _Recordset
-            Document.Property(STATE) = "checked out"
+            Document.Property(STATE_PROPERTY) = "checked out"
             Document.SaveProperties()
             Dim row As New Dictionary(Of String, String)
             row("DAV:href") = Document.Href
@@ -461,8 +461,8 @@ Namespace PKMCDO
         ''' Records the document's content and properties as its next version.
         ''' </summary>
         Public Sub Checkin(ByVal Document As KnowledgeDocument, Optional ByVal ActiveConnection As Object = Nothing, Optional ByVal Comment As String = "")
-            Document.Property(STATE) = "checked in"
-            Document.Property(COMMENT) = Comment
+            Document.Property(STATE_PROPERTY) = "checked in"
+            Document.Property(COMMENT_PROPERTY) = Comment
             Document.Save()
             Dim strFolder As String = KnowledgeDocument.VersionsFolder(Document.LocalPath)
             Directory.CreateDirectory(strFolder)
@@ -475,13 +475,13 @@ Namespace PKMCDO
         ''' Approves the document and its latest version.
         ''' </summary>
         Public Sub Publish(ByVal Document As KnowledgeDocument)
-            Document.Property(STATE) = "approved"
+            Document.Property(STATE_PROPERTY) = "approved"
             Document.SaveProperties()
             Dim list As List(Of String) = Versions(Document)
             If list.Count > 0 Then
                 Dim strFile As String = Path.Combine(KnowledgeDocument.VersionsFolder(Document.LocalPath), "." & list(list.Count - 1) & ".properties")
                 Dim props As Dictionary(Of String, String) = Store.ReadProperties(strFile)
-                props(STATE) = "approved"
+                props(STATE_PROPERTY) = "approved"
                 Store.WriteProperties(strFile, props)
             End If
         End Sub
