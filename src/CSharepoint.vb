@@ -592,7 +592,7 @@ Public Class CSharepoint
                 ' Appended fields are committed before SaveTo creates the folder at strPath.
                 kfNew.Fields.Update()
 
-                nRecCreateOpt = PKMCDO.RecordCreateOptionsEnum.adCreateNonCollection
+                nRecCreateOpt = PKMCDO.RecordCreateOptionsEnum.adCreateCollection
                 nRecOpenOpt = PKMCDO.RecordOpenOptionsEnum.adOpenSource
                 ' The folder is saved with this object's User and Password, not the credentials
                 ' held by the CSPFolder objects.

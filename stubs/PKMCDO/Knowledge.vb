@@ -152,8 +152,16 @@ Namespace PKMCDO
             Return Directory.Exists(strPath)
         End Function
 
+        ''' <summary>
+        ''' Only adCreateCollection makes a folder; without it the resource is an empty
+        ''' non-collection one, a file that nothing can be placed under.
+        ''' </summary>
         Protected Overrides Sub Create(ByVal strPath As String, ByVal nOptions As RecordCreateOptionsEnum)
-            Directory.CreateDirectory(strPath)
+            If (nOptions And RecordCreateOptionsEnum.adCreateCollection) = 0 Then
+                File.WriteAllBytes(strPath, New Byte() {})
+            Else
+                Directory.CreateDirectory(strPath)
+            End If
         End Sub
 
         Public ReadOnly Property HasSubs() As Boolean
