@@ -247,13 +247,14 @@ Public Class SPTreeView
 
                     'add source to destination
                     If Me.DummyChildNode(tnDestination) Then
-                        ' The placeholder is removed first, so that the clone is not shown next to
-                        ' an empty node.
-                        Call tnDestination.Nodes.Clear()
+                        ' The placeholder is replaced by the destination's own subfolders first,
+                        ' so that the clone is shown beside them and not next to an empty node.
+                        Call Me.FillBranch(tnDestination)
                     End If
                     ' A node cannot belong to two trees at once, so the dragged node is cloned
                     ' along with the branch already loaded below it.
-                    Call tnDestination.Nodes.Add(CType(tnSource.Clone(), TreeNode))
+                    Dim tnCopy As TreeNode = CType(tnSource.Clone(), TreeNode)
+                    Call tnDestination.Nodes.Add(tnCopy)
                     Call tnDestination.Expand()
                     ' This forces a repaint now, because the copy below blocks the UI thread until
                     ' it finishes.
@@ -266,7 +267,7 @@ Public Class SPTreeView
                         Call MFeedback.Output("Failure whilst copying branch", True, "Branch Copy Error", MessageBoxButtons.OK, MessageBoxDefaultButton.Button1, MessageBoxIcon.Error)
 
                         'and remove dragged branch
-                        tnDestination.Nodes.Clear()
+                        tnCopy.Remove()
 
                     Else
 

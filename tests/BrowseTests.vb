@@ -14,14 +14,6 @@ Public Class BrowseTests
         m_store.Document("portal01.example/Sales/Inbox/note.txt", "note")
     End Sub
 
-    Private Shared Function Names(ByVal nodes As TreeNodeCollection) As String()
-        Dim list As New List(Of String)
-        For Each tn As TreeNode In nodes
-            list.Add(tn.Text)
-        Next
-        Return list.ToArray()
-    End Function
-
     Private Shared Function Connect(ByVal frm As MainForm) As TreeView
         frm.m_ucSrcTV.m_cbServers.SelectedIndex = 0
         frm.m_ucSrcTV.m_btnConnect.PerformClick()

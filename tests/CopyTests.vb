@@ -25,7 +25,7 @@ Imports System.Reflection
         For n As Integer = 1 To 11
             m_store.Document("portal01.example/Marketing/Bulk/d" & n.ToString("00") & ".txt", n.ToString)
         Next
-        m_store.Folder("portal02.example/Archive/Inbox")
+        m_store.Folder("portal02.example/Archive/Inbox/Old")
         m_store.Folder("portal02.example/Archive/Smart")
     End Sub
 
@@ -59,7 +59,8 @@ Imports System.Reflection
                 Drop(frm, frm.m_ucSrcTV.m_tvSPNodes.Nodes(0).Nodes(1), tnDest)
                 Assert.AreEqual(New String() {"Are you sure you want to copy Documents to Inbox?"}, dlgs.Messages.ToArray())
             End Using
-            Assert.AreEqual("Documents", tnDest.Nodes(0).Text)
+            ' Dropped before it was expanded, the destination lists its own subfolder too.
+            Assert.AreEqual(New String() {"Old", "Documents"}, Names(tnDest.Nodes))
         End Using
         Dim strDest As String = "portal02.example/Archive/Inbox/Documents/"
         Assert.AreEqual("the plan", m_store.Read(strDest & "plan.txt"))
@@ -109,7 +110,7 @@ Imports System.Reflection
                 Drop(frm, frm.m_ucSrcTV.m_tvSPNodes.Nodes(0).Nodes(2), tnDest)
                 Assert.AreEqual(New String() {"Are you sure you want to copy Gone to Inbox?", "Failure whilst copying branch"}, dlgs.Messages.ToArray())
             End Using
-            Assert.AreEqual(0, tnDest.Nodes.Count)
+            Assert.AreEqual(New String() {"Documents", "Old"}, Names(tnDest.Nodes))
         End Using
     End Sub
 

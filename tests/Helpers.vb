@@ -89,6 +89,17 @@ Public Module Program
     End Sub
 
     ''' <summary>
+    ''' The texts of these tree nodes, in order.
+    ''' </summary>
+    Public Function Names(ByVal nodes As TreeNodeCollection) As String()
+        Dim list As New List(Of String)
+        For Each tn As TreeNode In nodes
+            list.Add(tn.Text)
+        Next
+        Return list.ToArray()
+    End Function
+
+    ''' <summary>
     ''' The main window of a later start, with audio off and these servers saved.
     ''' </summary>
     Public Function Started(ParamArray servers() As CServerInfo) As MainForm
