@@ -41,6 +41,9 @@ Public Class SPTreeView
         ' the new source is bound.
         Me.m_cbServers.DataSource = Nothing
         Me.m_cbServers.DisplayMember = "Name"
+        ' Both panes get the same list, so each binds it in a context of its own; otherwise
+        ' picking a server in one pane picks it in the other too.
+        Me.m_cbServers.BindingContext = New BindingContext
         Me.m_cbServers.DataSource = al
     End Sub
 
@@ -58,14 +61,20 @@ Public Class SPTreeView
 
         Dim tn As TreeNode, nCount As Integer, strPortal As String
 
+        ' ValueMember is URL, so the server is the URL of the selected item; with nothing
+        ' selected there is none to connect to.
+        If Me.m_cbServers.SelectedValue Is Nothing Then
+            Call MFeedback.Output("You must select a server in order to connect to it", True, "Connect to SPS", MessageBoxButtons.OK, MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxIcon.Warning)
+            Cursor.Current = Cursors.Default
+            Exit Sub
+        End If
+
         'tidy up
         Me.m_tvSPNodes.Nodes.Clear()
         m_alPortals.Clear()
 
         'get portals associated with this server
         m_sp.Server = Me.m_cbServers.SelectedValue.ToString()
-        ' ValueMember is URL, so the server is the URL of the selected item. With nothing
-        ' selected, SelectedValue is Nothing and this call throws.
         m_sp.User = Me.m_tbUsername.Text
         m_sp.Password = Me.m_tbPassword.Text
         m_alPortals = m_sp.GetPortals()

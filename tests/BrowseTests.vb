@@ -40,6 +40,18 @@ Public Class BrowseTests
         End Using
     End Sub
 
+    <Test()> Public Sub ConnectWarnsWhenNoServerIsPickedInItsOwnPane()
+        Using frm As MainForm = Started(New CServerInfo("Portal 01", "http://portal01.example"), New CServerInfo("Portal 02", "http://portal02.example"))
+            frm.m_ucSrcTV.m_cbServers.SelectedIndex = -1
+            frm.m_ucDestTV.m_cbServers.SelectedIndex = 1
+            Using dlgs As New Dialogs(Function(s) DialogResult.OK)
+                frm.m_ucSrcTV.m_btnConnect.PerformClick()
+                Assert.AreEqual(New String() {"You must select a server in order to connect to it"}, dlgs.Messages.ToArray())
+            End Using
+            Assert.AreEqual(0, frm.m_ucSrcTV.m_tvSPNodes.Nodes.Count)
+        End Using
+    End Sub
+
     <Test()> Public Sub ExpandingAFolderLoadsItsSubfoldersOnceWithIconsByType()
         Using frm As MainForm = Started(New CServerInfo("Portal 01", "http://portal01.example"))
             Dim tnDocs As TreeNode = Connect(frm).Nodes(0).Nodes(0)
