@@ -231,9 +231,13 @@ Partial Public Class OptionsDialog
                 Dim newServerInfo As New CServerInfo(editDlg.ServerName, editDlg.AccessURL)
 
                 ' The old row is removed before re-adding so that an unchanged URL is not
-                ' rejected as a duplicate of itself.
+                ' rejected as a duplicate of itself. A URL that another row holds is refused:
+                ' the old row comes back and the list entry keeps its details.
                 m_lvServers.SelectedItems(0).Remove()
-                AddServer(newServerInfo)
+                If Not AddServer(newServerInfo) Then
+                    AddServer(serverInfo)
+                    newServerInfo = serverInfo
+                End If
 
                 Dim iFor As Integer
                 Dim tmpInfo As CServerInfo

@@ -64,6 +64,14 @@ Public Class OptionsTests
         Using dlg As New OptionsDialog(al)
             dlg.Show()
             dlg.m_lvServers.Items(1).Selected = True
+            ' A URL that another row holds is refused and the server stays as it was.
+            Using New Dialogs(Function(s) DialogResult.OK, Sub(f) Fill(f, "Renamed", "http://portal01.example"))
+                dlg.m_btnEdit.PerformClick()
+            End Using
+            Assert.AreEqual(2, dlg.m_lvServers.Items.Count)
+            Assert.AreEqual("http://portal02.example", CType(al(1), CServerInfo).URL)
+
+            dlg.m_lvServers.Items(1).Selected = True
             Using New Dialogs(Function(s) DialogResult.OK, Sub(f) Fill(f, "Renamed", "http://portal03.example"))
                 dlg.m_btnEdit.PerformClick()
             End Using
