@@ -4,7 +4,7 @@ Imports System.ComponentModel
 Public Class AboutDialog
 
     ' Items
-    Protected m_strLink As String
+    Protected m_strLink As String = ""
 
     ' Link to which to reference when user clicks on logo
     Public Property Link() As String
@@ -54,8 +54,7 @@ Public Class AboutDialog
     End Sub
 
     Private Sub OnLogo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_pbLogo.Click
-        ' Link must be set before the logo can be clicked; an empty string makes the click do
-        ' nothing.
+        ' Until Link is set the string is empty and the click does nothing.
         If (m_strLink.Length > 0) Then
             ' Opens the link with the shell's default handler, so a web address opens in the
             ' default browser.
@@ -71,5 +70,6 @@ Public Class AboutDialog
         ' 0 to 501.
         Dim r As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         g.DrawRectangle(p, r)
+        p.Dispose()
     End Sub
 End Class

@@ -64,10 +64,12 @@ Public Class FadeForm
 
 
     ''' <summary>
-    ''' Closing is not cancelled here. The fade runs first and blocks the UI thread while it plays.
+    ''' Closing is not cancelled here. The Closing event is raised first; unless a listener
+    ''' cancels, the fade then runs and blocks the UI thread while it plays.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
-        Fade()
+        MyBase.OnClosing(e)
+        If Not e.Cancel Then Fade()
     End Sub
 
 

@@ -25,7 +25,7 @@ Public Class MainForm
     ''' The form fades out before it closes.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
-        Me.Fade(True)
+        MyBase.OnClosing(e)
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
@@ -83,6 +83,7 @@ Public Class MainForm
             Options_Click(Me, Nothing)
         End If
 
+        MyBase.OnLoad(e)
     End Sub
 
     Private Sub About_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_miAbout.Click

@@ -334,6 +334,7 @@ Partial Public Class OptionsDialog
         ' The default DirectoryEntry binds to the current domain root, whose Name has the form
         ' "DC=corp". Dropping three characters gives "corp" as the suggested domain.
         domainDlg.DomainName = entry.Name.Substring(3)
+        entry.Dispose()
 
         Dim XPFormatter As New XPFormat
 
@@ -380,6 +381,7 @@ Partial Public Class OptionsDialog
                 ' the parent painted while the UI thread is held in the loop.
                 System.Threading.Thread.Sleep(50)
             Loop While bWaiting
+            mre.Close()
 
             ' Update the count of total servers detected
             Dim iTotal As Integer
@@ -460,6 +462,7 @@ Partial Public Class OptionsDialog
     Protected Overloads Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
         RefreshList()
+        MyBase.OnLoad(e)
 
     End Sub
 

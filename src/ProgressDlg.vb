@@ -37,7 +37,7 @@ Partial Public Class ProgressDlg
 
 #Region "Member Variables/Properties"
     Protected m_bCancel As Boolean = False
-    Protected m_strLink As String
+    Protected m_strLink As String = ""
 
     Private m_parent As System.Windows.Forms.Form = Nothing
 
@@ -69,7 +69,7 @@ Partial Public Class ProgressDlg
     End Sub
 
     Private Sub OnLogo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_pbLogo.Click
-        ' Link must be set before the logo is clicked; a Nothing value throws here.
+        ' Until Link is set the string is empty and the click does nothing.
         If (m_strLink.Length > 0) Then
             System.Diagnostics.Process.Start(m_strLink)
         End If
@@ -84,6 +84,7 @@ Partial Public Class ProgressDlg
         ' inside the form. For example, a 502-pixel-wide form gets x from 0 to 501.
         Dim rect As System.Drawing.Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         g.DrawRectangle(aPen, rect)
+        aPen.Dispose()
 
     End Sub
 

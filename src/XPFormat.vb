@@ -22,11 +22,10 @@ Public Class XPFormat
 
     ' Constructor and get validity
     Sub New()
-        ' Major and minor are tested separately, so 5.1 passes while 5.0 and 6.0 do not. A
-        ' manifest file must also sit beside the executable.
+        ' Version 5.1 (XP) and every later one pass, while 5.0 does not. A manifest file must
+        ' also sit beside the executable.
         m_bXPAndManifest = _
-            ((Environment.OSVersion.Version.Major > 4) AndAlso _
-           (Environment.OSVersion.Version.Minor > 0) AndAlso _
+            ((Environment.OSVersion.Version >= New Version(5, 1)) AndAlso _
            (System.IO.File.Exists(Application.ExecutablePath & ".manifest")))
     End Sub
 
