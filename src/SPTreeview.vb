@@ -56,18 +56,17 @@ Public Class SPTreeView
 
     Private Sub Connect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_btnConnect.Click
 
-        Cursor.Current = Cursors.WaitCursor
-        MFeedback.Output("Connecting...", False, "", MessageBoxButtons.OK, MessageBoxDefaultButton.Button1, MessageBoxIcon.Information)
-
-        Dim tn As TreeNode, nCount As Integer, strPortal As String
-
         ' ValueMember is URL, so the server is the URL of the selected item; with nothing
         ' selected there is none to connect to.
         If Me.m_cbServers.SelectedValue Is Nothing Then
             Call MFeedback.Output("You must select a server in order to connect to it", True, "Connect to SPS", MessageBoxButtons.OK, MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxIcon.Warning)
-            Cursor.Current = Cursors.Default
             Exit Sub
         End If
+
+        Cursor.Current = Cursors.WaitCursor
+        MFeedback.Output("Connecting...", False, "", MessageBoxButtons.OK, MessageBoxDefaultButton.Button1, MessageBoxIcon.Information)
+
+        Dim tn As TreeNode, nCount As Integer, strPortal As String
 
         'tidy up
         Me.m_tvSPNodes.Nodes.Clear()
