@@ -186,7 +186,7 @@ Public Class CSharepoint
     Public Shared Function LocateSPServers(ByVal strDomain As String) As ArrayList
         Dim arrServers As New ArrayList
         Dim directoryObject As DirectoryEntry
-        Dim src As SearchResult
+        Dim result As SearchResult
         Dim allResults As SearchResultCollection
 
         ' the servername are needed from this tree. 
@@ -209,12 +209,12 @@ Public Class CSharepoint
         If Not allResults Is Nothing Then
             ' iterate over the results
             Dim strSearch As String = "Sharepoint Portal Server"
-            For Each src In allResults
+            For Each result In allResults
                 ' get the directoryentry
-                Dim myResultPath As DirectoryEntry = src.GetDirectoryEntry
+                Dim resultEntry As DirectoryEntry = result.GetDirectoryEntry
                 ' DirectoryEntry.Name is the relative name such as "CN=SRV01"; Substring(3) drops
                 ' "CN=" to leave "SRV01".
-                Dim strServer As String = myResultPath.Name.Substring(3)
+                Dim strServer As String = resultEntry.Name.Substring(3)
                 If (ServiceExists(strServer, strSearch) = True) Then
                     arrServers.Add(strServer)
                 End If
@@ -277,11 +277,11 @@ Public Class CSharepoint
 
                 'Iterate Recordset
                 Do Until rst.EOF = True
-                    Dim temp As String = rst.Fields("DAV:href").Value.ToString
+                    Dim strHREF As String = rst.Fields("DAV:href").Value.ToString
 
                     ' One workspace object is reopened for every row instead of creating a new one
                     ' each time.
-                    kw.DataSource.Open(temp, , PKMCDO.ConnectModeEnum.adModeRead, , , m_strUser, m_strPassword)
+                    kw.DataSource.Open(strHREF, , PKMCDO.ConnectModeEnum.adModeRead, , , m_strUser, m_strPassword)
                     arrRet.Add(kw.CatalogName)
                     rst.MoveNext()
                 Loop
@@ -314,14 +314,14 @@ Public Class CSharepoint
                     Dim strDispName As String = rt.Fields("DAV:displayname").Value.ToString
                     Dim strHREF As String = rt.Fields("DAV:href").Value.ToString
 
-                    Dim kfRecordSet As New PKMCDO.KnowledgeFolderClass()
+                    Dim kfSubFolder As New PKMCDO.KnowledgeFolderClass()
                     ' Each subfolder is opened on its own to read its hidden flag, content class
                     ' and whether it has subfolders.
-                    kfRecordSet.DataSource.Open(strHREF, , PKMCDO.ConnectModeEnum.adModeRead, , , m_strUser, m_strPassword)
+                    kfSubFolder.DataSource.Open(strHREF, , PKMCDO.ConnectModeEnum.adModeRead, , , m_strUser, m_strPassword)
 
-                    Dim bHidden As Boolean = kfRecordSet.IsHidden
-                    Dim nFolderType As CSPFolder.FolderType = CSPFolder.GetFolderType(kfRecordSet.ContentClass)
-                    Dim bSubFolders As Boolean = kfRecordSet.HasSubs
+                    Dim bHidden As Boolean = kfSubFolder.IsHidden
+                    Dim nFolderType As CSPFolder.FolderType = CSPFolder.GetFolderType(kfSubFolder.ContentClass)
+                    Dim bSubFolders As Boolean = kfSubFolder.HasSubs
                     Dim spFolder As CSPFolder = New CSPFolder(strDispName, _
                         strHREF, m_strUser, m_strPassword, bSubFolders, nFolderType, bHidden)
 

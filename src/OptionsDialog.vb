@@ -73,11 +73,11 @@ Partial Public Class OptionsDialog
 
     '////////////////////////////////////////////////////////////
     ' AddServer
-    ' Description: Responsible for adding a workspace to the
-    ' list of workspaces available in the options dialog
+    ' Description: Responsible for adding a server to the
+    ' list of servers available in the options dialog
     '//////////////////////////////////////////////////////////
     ' Can be Overloaded to Allow Addition of specific 
-    'properties for each WS
+    'properties for each server
     '///////////////////////////////////////////////////////////
     Public Function AddServer(ByVal sInfo As CServerInfo, Optional ByVal bSelectAndIndex As Boolean = False) As Boolean
 
@@ -133,22 +133,22 @@ Partial Public Class OptionsDialog
     'Scope: public
     'Desrciption: Handles the deletion of a server from the list of available SPs
     '/////////////////////////////////////////////////////////////////////////////
-    Public Function DeleteServer(ByVal wsInfo As CServerInfo) As Boolean
+    Public Function DeleteServer(ByVal sInfo As CServerInfo) As Boolean
 
         Dim listEnum As IEnumerator
-        Dim newLVItem As ListViewItem
+        Dim lvItem As ListViewItem
         Dim bRemoved As Boolean = False
 
         listEnum = m_lvServers.Items.GetEnumerator
 
         Do While listEnum.MoveNext
 
-            newLVItem = CType(listEnum.Current, ListViewItem)
+            lvItem = CType(listEnum.Current, ListViewItem)
 
-            If newLVItem.SubItems(1).Text = wsInfo.URL Then
+            If lvItem.SubItems(1).Text = sInfo.URL Then
                 ' The item collection changes here, so the loop stops at the first row with
                 ' that URL.
-                m_lvServers.Items.Remove(newLVItem)
+                m_lvServers.Items.Remove(lvItem)
                 bRemoved = True
                 Exit Do
             End If
@@ -289,20 +289,20 @@ Partial Public Class OptionsDialog
 
             If MFeedback.Output(strMsg, True, strCaption, MessageBoxButtons.YesNo, MessageBoxDefaultButton.Button1, MessageBoxIcon.Warning) = DialogResult.Yes Then
 
-                Dim workSpace As New CServerInfo(listItem.Text, listItem.SubItems(1).Text)
-                Dim wsEnum As IEnumerator
+                Dim serverInfo As New CServerInfo(listItem.Text, listItem.SubItems(1).Text)
+                Dim serverEnum As IEnumerator
 
-                wsEnum = m_alServers.GetEnumerator
+                serverEnum = m_alServers.GetEnumerator
 
-                Do While wsEnum.MoveNext
+                Do While serverEnum.MoveNext
 
-                    Dim tmpWorkspace As CServerInfo = CType(wsEnum.Current, CServerInfo)
+                    Dim tmpInfo As CServerInfo = CType(serverEnum.Current, CServerInfo)
 
-                    If tmpWorkspace.URL = workSpace.URL Then
+                    If tmpInfo.URL = serverInfo.URL Then
                         ' Removing from the ArrayList invalidates this enumerator, so the loop
                         ' must exit straight after.
-                        m_alServers.Remove(wsEnum.Current)
-                        DeleteServer(workSpace)
+                        m_alServers.Remove(serverEnum.Current)
+                        DeleteServer(serverInfo)
                         Exit Do
                     End If
 
@@ -439,22 +439,22 @@ Partial Public Class OptionsDialog
 
     '////////////////////////////////////////////////////////////
     ' RefreshList
-    ' Description: Handles filling the options dialog company listview
+    ' Description: Handles filling the options dialog server listview
     '////////////////////////////////////////////////////////////
     Protected Sub RefreshList()
         'prepare the enumerator 
-        Dim companyEnum As IEnumerator
-        companyEnum = m_alServers.GetEnumerator
+        Dim serverEnum As IEnumerator
+        serverEnum = m_alServers.GetEnumerator
 
         'now go thru loop
-        Dim companyInfo As CServerInfo
+        Dim serverInfo As CServerInfo
         ' Rebuilt from m_alServers on each load. Entries sharing a URL show once, and the
         ' first one is kept.
         m_lvServers.Items.Clear()
 
-        While companyEnum.MoveNext
-            companyInfo = CType(companyEnum.Current, CServerInfo)
-            AddServer(companyInfo)
+        While serverEnum.MoveNext
+            serverInfo = CType(serverEnum.Current, CServerInfo)
+            AddServer(serverInfo)
         End While
     End Sub
 
