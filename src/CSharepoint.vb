@@ -308,7 +308,6 @@ Public Class CSharepoint
         Try
             kf.DataSource.Open(strOpen, , PKMCDO.ConnectModeEnum.adModeRead, , , m_strUser, m_strPassword)
             If (kf.HasSubs) Then
-                Dim nCount As Integer = 0
                 Dim rt As PKMCDO._Recordset = kf.Subfolders
                 Do Until rt.EOF = True
                     Dim strDispName As String = rt.Fields("DAV:displayname").Value.ToString
@@ -327,14 +326,12 @@ Public Class CSharepoint
 
                     arrRet.Add(spFolder)
                     rt.MoveNext()
-                    nCount += 1
                 Loop
             End If
 
         Catch ex As Exception
             ' Any failure returns Nothing rather than an empty list; callers must tell an error
             ' (Nothing) apart from a folder with no subfolders (empty list).
-            arrRet = Nothing
             Return Nothing
         Finally
             kf = Nothing
@@ -496,7 +493,6 @@ Public Class CSharepoint
                 'Smart folders need to copy the entire version history
                 Dim rHist As PKMCDO._Recordset = kvSrc.VersionHistory(kdSrc)
                 Dim bNeedCheckOut As Boolean = False
-                Dim bNeedCheckIn As Boolean = False
                 ' A document with no version history is copied once as its current content.
                 If (rHist.EOF = True) Then
                     CheckinDoc(kdSrc, kdNew, False, strNewDocPath, destSF, kvDest)
@@ -544,65 +540,53 @@ Public Class CSharepoint
         Dim bRet As Boolean = False
 
         Try
-            Dim nRecCreateOpt As PKMCDO.RecordCreateOptionsEnum
-            Dim nRecOpenOpt As PKMCDO.RecordOpenOptionsEnum
+            'Create the new folder that the source is copied to
+            Dim kfNew As New PKMCDO.KnowledgeFolderClass()
 
-            Try
-                'Create a new document and the destination folder copied to
-                Dim kfNew As New PKMCDO.KnowledgeFolderClass()
+            'Create the destination before adding all the properties
+            kfNew.ContentClass = srcSF.ContentClass
+            kfNew.DefaultContentClass = srcSF.DefaultContentClass
+            kfNew.IsHidden = srcSF.IsHidden
+            kfNew.IsReadOnly = srcSF.IsReadOnly
+            kfNew.PromptToAuthenticate = srcSF.PromptToAuthenticate
+            kfNew.ExpectedContentClass = srcSF.ExpectedContentClass
+            kfNew.DefaultDocument = srcSF.DefaultDocument
 
-                'Create the destination before adding all the properties
-                kfNew.ContentClass = srcSF.ContentClass
-                kfNew.DefaultContentClass = srcSF.DefaultContentClass
-                kfNew.IsHidden = srcSF.IsHidden
-                kfNew.IsReadOnly = srcSF.IsReadOnly
-                kfNew.PromptToAuthenticate = srcSF.PromptToAuthenticate
-                kfNew.ExpectedContentClass = srcSF.ExpectedContentClass
-                kfNew.DefaultDocument = srcSF.DefaultDocument
+            ' Role lists are copied only for smart folders.
+            If (srcSF.ContentClass = "urn:content-classes:smartfolder") Then
+                kfNew.PublishingModel = srcSF.PublishingModel
+                kfNew.Authors = srcSF.Authors
+                kfNew.Readers = srcSF.Readers
+                kfNew.Approvers = srcSF.Approvers
+                kfNew.Coordinators = srcSF.Coordinators
+            End If
+            kfNew.RolesAreInherited = srcSF.RolesAreInherited
 
-                ' Role lists are copied only for smart folders.
-                If (srcSF.ContentClass = "urn:content-classes:smartfolder") Then
-                    kfNew.PublishingModel = srcSF.PublishingModel
-                    kfNew.Authors = srcSF.Authors
-                    kfNew.Readers = srcSF.Readers
-                    kfNew.Approvers = srcSF.Approvers
-                    kfNew.Coordinators = srcSF.Coordinators
-                End If
-                kfNew.RolesAreInherited = srcSF.RolesAreInherited
+            Dim nField As PKMCDO.Field
+            For Each nField In srcSF.Fields
+                ' Only the security descriptor fields are copied onto the new folder; every
+                ' other custom field is left behind.
+                Select Case nField.Name
+                    Case _
+                    "publishing:security:TahoeUserDACL", _
+                    "publishing:security:TahoePubDACL", _
+                    "publishing:security:TahoeDACL", _
+                    "publishing:security:ExchangeUserDACL", _
+                    "publishing:security:ExchangePubDACL", _
+                    "http://schemas.microsoft.com/exchange/ntsecuritydescriptor"
+                        kfNew.Fields.Append(nField.Name, nField.Type, nField.DefinedSize, , nField.Value)
+                End Select
+            Next
+            ' Appended fields are committed before SaveTo creates the folder at strPath.
+            kfNew.Fields.Update()
 
-                Dim nField As PKMCDO.Field
-                Dim nAttrib As PKMCDO.FieldAttributeEnum
-                Dim strName As String
-                For Each nField In srcSF.Fields
-                    nAttrib = nField.Attributes
-                    strName = nField.Name
-                    ' Only the security descriptor fields are copied onto the new folder; every
-                    ' other custom field is left behind.
-                    Select Case nField.Name
-                        Case _
-                        "publishing:security:TahoeUserDACL", _
-                        "publishing:security:TahoePubDACL", _
-                        "publishing:security:TahoeDACL", _
-                        "publishing:security:ExchangeUserDACL", _
-                        "publishing:security:ExchangePubDACL", _
-                        "http://schemas.microsoft.com/exchange/ntsecuritydescriptor"
-                            kfNew.Fields.Append(nField.Name, nField.Type, nField.DefinedSize, , nField.Value)
-                    End Select
-                Next
-                ' Appended fields are committed before SaveTo creates the folder at strPath.
-                kfNew.Fields.Update()
-
-                nRecCreateOpt = PKMCDO.RecordCreateOptionsEnum.adCreateCollection
-                nRecOpenOpt = PKMCDO.RecordOpenOptionsEnum.adOpenSource
-                ' The folder is saved with this object's User and Password, not the credentials
-                ' held by the CSPFolder objects.
-                kfNew.DataSource.SaveTo(strPath, Nothing, PKMCDO.ConnectModeEnum.adModeReadWrite, _
-                    nRecCreateOpt, nRecOpenOpt, User, Password)
-                bRet = True
-            Catch e As Exception
-            End Try
-
-        Finally
+            ' The folder is saved with this object's User and Password, not the credentials
+            ' held by the CSPFolder objects.
+            kfNew.DataSource.SaveTo(strPath, Nothing, PKMCDO.ConnectModeEnum.adModeReadWrite, _
+                PKMCDO.RecordCreateOptionsEnum.adCreateCollection, PKMCDO.RecordOpenOptionsEnum.adOpenSource, _
+                User, Password)
+            bRet = True
+        Catch e As Exception
         End Try
 
         Return bRet

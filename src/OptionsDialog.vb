@@ -50,12 +50,10 @@ Partial Public Class OptionsDialog
         Dim lstEnumerator As IEnumerator
         Dim lvItem As ListViewItem
         Dim iIndex As Integer
-        Dim bFound As Boolean
 
         lstEnumerator = m_lvServers.Items.GetEnumerator
         ' -1 means no row has that URL.
         iIndex = -1
-        bFound = False
 
         Do While lstEnumerator.MoveNext
             lvItem = CType(lstEnumerator.Current, ListViewItem)
