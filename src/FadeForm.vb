@@ -87,13 +87,13 @@ Public Class AssemblyInfo
 
     Public ReadOnly Property AsmName() As String
         Get
-            Return Me.myType.Assembly.GetName.Name.ToString
+            Return Me.myType.Assembly.GetName.Name
         End Get
     End Property
 
     Public ReadOnly Property AsmFQName() As String
         Get
-            Return Me.myType.Assembly.GetName.FullName.ToString
+            Return Me.myType.Assembly.GetName.FullName
         End Get
     End Property
 

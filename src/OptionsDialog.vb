@@ -173,7 +173,7 @@ Partial Public Class OptionsDialog
         ' has been switched to System.
         If m_btnAdd.FlatStyle = FlatStyle.System Then
 
-            XPFormatter.PrepareForXP(CType(addDlg, Form))
+            XPFormatter.PrepareForXP(addDlg)
 
         End If
 
@@ -220,7 +220,7 @@ Partial Public Class OptionsDialog
 
             If m_btnAdd.FlatStyle = FlatStyle.System Then
 
-                XPFormatter.PrepareForXP(CType(editDlg, Form))
+                XPFormatter.PrepareForXP(editDlg)
 
             End If
 
@@ -338,7 +338,7 @@ Partial Public Class OptionsDialog
 
         If m_btnAdd.FlatStyle = FlatStyle.System Then
 
-            XPFormatter.PrepareForXP(CType(domainDlg, Form))
+            XPFormatter.PrepareForXP(domainDlg)
 
         End If
 

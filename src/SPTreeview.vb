@@ -222,7 +222,7 @@ Public Class SPTreeView
             Dim tv As TreeView = CType(sender, TreeView), _
                 ptScreen As Point = New Point(e.X, e.Y), _
                 ptClient As Point = tv.PointToClient(ptScreen), _
-                tnDestination As TreeNode = CType(sender, TreeView).GetNodeAt(ptClient), _
+                tnDestination As TreeNode = tv.GetNodeAt(ptClient), _
                 tnSource As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 
             'only folder nodes can be copied or receive a copy
