@@ -21,13 +21,6 @@ Public Class MainForm
         InitializeComponent()
     End Sub
 
-    ''' <summary>
-    ''' The form fades out before it closes.
-    ''' </summary>
-    Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
-        MyBase.OnClosing(e)
-    End Sub
-
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         ' Check for XP style
         If (m_xpFormat.ValidForXPStyle = True) Then ' We have XP
